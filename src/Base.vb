@@ -1,6 +1,15 @@
 Module Base
     Public garyUnused As New ArrayList
 
+    ''' <summary>
+    ''' Image list indices of the media icons; 0 is the vinyl.
+    ''' </summary>
+    Public Enum ePlayBar
+        Audio = 1
+        Video = 2
+        Unknown = 3
+    End Enum
+
      ''' <summary>
      ''' Maps the extension, ignoring case, to an icon index. A path with no dot, or with a dot only
      ''' at the start, keeps the index 3.

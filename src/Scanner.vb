@@ -34,6 +34,22 @@ Public Class Scanner
     Private mForm As frmMain
 #End Region
 
+    ''' <summary>
+    ''' Every report goes to frmForm, through the form's own status, progress and list methods.
+    ''' </summary>
+    Public Sub New(ByVal frmForm As frmMain)
+        Try
+            mForm = frmForm
+            mdltDisplayStatus = AddressOf mForm.StatusBarInfo
+            mdltStatusBarProgressMax = AddressOf mForm.StatusBarProgressMax
+            mdltStatusBarProgress = AddressOf mForm.StatusBarProgress
+            mdltAddItems = AddressOf mForm.AddItems
+            mdltAddUnused = AddressOf mForm.AddUnused
+        Catch exp As Exception
+            LogEx.LogException(exp)
+        End Try
+    End Sub
+
     Public Property CurrentTab() As Short
         Get
             Return miCurrentTab
@@ -99,7 +115,7 @@ Public Class Scanner
             dMedia = New MediaInfo
 
             mForm.Invoke(mdltDisplayStatus, New Object() {"Reviewing: " & sFilePath})
-            If Not CheckForDupilcates(sFilePath, maryMedia, "MediaPath", dMedia) Then
+            If Not CheckForDupilcates(sFilePath, maryMedia, "FilePath", dMedia) Then
                 If GetMediaDetails(sFilePath, "0", dMedia) Then
                     maryMedia.Add(dMedia)
                 End If
@@ -250,7 +266,7 @@ Public Class Scanner
             For Each fSearch In dirSearch.GetFiles()
                 If IsFileAcceptable(fSearch.Extension) Then
                     dInfo = New MediaInfo
-                    If Not CheckForDupilcates(fSearch.FullName, maryMedia, "MediaPath", dInfo) Then
+                    If Not CheckForDupilcates(fSearch.FullName, maryMedia, "FilePath", dInfo) Then
                         If bCount Then
                             miStatusMax += 1
                         Else
@@ -294,7 +310,7 @@ Public Class Scanner
             Dim xmlAttribute As Xml.XmlNode
             Dim ts As TimeSpan
 
-            xmlAttribute = mxmlDoc.SelectSingleNode("/VirtualDJ_Database/Song[@FilePath=" & XPathLiteral(XMLCode(sMediaPath)) & "]")
+            xmlAttribute = mxmlDoc.SelectSingleNode("/VirtualDJ_Database/Song[@FilePath=" & XPathLiteral(sMediaPath) & "]")
             ' Fallback: a database file at the root of the track's drive, taken from the first two
             ' characters, e.g. "D:" for "D:\Music\a.mp3". It is loaded anew for every track
             ' missing from mxmlDoc.
@@ -305,7 +321,7 @@ Public Class Scanner
                     Dim xmlDoc As New XmlDocument
                     xmlDoc.Load(sXMLPath)
 
-                    xmlAttribute = xmlDoc.SelectSingleNode("/VirtualDJ_Database/Song[@FilePath=" & XPathLiteral(XMLCode(sMediaPath)) & "]")
+                    xmlAttribute = xmlDoc.SelectSingleNode("/VirtualDJ_Database/Song[@FilePath=" & XPathLiteral(sMediaPath) & "]")
                     If Not xmlAttribute Is Nothing Then
                         bSuccess = True
                     End If

@@ -157,6 +157,59 @@ Public Class frmMain
 
     End Sub
 
+    ''' <summary>
+    ''' Reads the fields written by CreateFieldsXML. Without that file the export list's own
+    ''' columns are taken, in their order.
+    ''' </summary>
+    Private Sub ReadFieldsXML(ByVal sXMLFile As String)
+
+        Dim iCount As Short
+        Dim objFields As Fields
+        Dim objXML As XmlDocument
+        Dim objNode As XmlNode
+
+        Try
+            maryFields.Clear()
+
+            If File.Exists(sXMLFile) Then
+                objXML = New XmlDocument
+                objXML.Load(sXMLFile)
+
+                For Each objNode In objXML.SelectNodes("/DJT2_Fields/Field")
+                    objFields = New Fields
+
+                    With objFields
+                        .Name = objNode.Attributes("Name").Value
+                        .Order = CShort(objNode.Attributes("Order").Value)
+                        .Visible = CBool(objNode.Attributes("Visible").Value)
+                        .Width = CShort(objNode.Attributes("Width").Value)
+                    End With
+
+                    maryFields.Add(objFields)
+                Next
+
+                objXML = Nothing
+            Else
+                For iCount = 0 To lvwExport.Columns.Count - 1
+                    objFields = New Fields
+
+                    With objFields
+                        .Name = lvwExport.Columns(iCount).Text
+                        .Order = iCount
+                        .Width = CShort(lvwExport.Columns(iCount).Width)
+                        .Visible = True
+                    End With
+
+                    maryFields.Add(objFields)
+                Next
+            End If
+
+        Catch objException As Exception
+            logEx.LogException(objException)
+        End Try
+
+    End Sub
+
     Private Sub Export()
 
         Dim objsfd As SaveFileDialog
@@ -462,11 +515,12 @@ Public Class frmMain
                 If bPlaylists Then Me.GetMediaPlaylists(objMediaInfo)
             End With
 
-            ' The folder is stored with its trailing backslash for Open Folder. When the path has
-            ' no backslash, the Tag keeps whatever it held before.
+            ' The folder is stored with its trailing backslash for Open Folder, which is then
+            ' enabled. When the path has no backslash, the Tag keeps whatever it held before.
             If iPos > 0 Then
                 sPath = objMediaInfo.FilePath.Substring(0, iPos + 1)
                 mnuOpenFolder.Tag = sPath
+                EnableMenus()
             End If
 
         Catch objException As Exception
@@ -1067,6 +1121,7 @@ Public Class frmMain
                             iIcon = Base.MediaIcon(objMediaInfo.FilePath)
 
                             With objMediaNode
+                                .Name = objMediaInfo.FilePath
                                 .Tag = objMediaInfo.FilePath
                                 .Text = objMediaInfo.Artist & " - " & objMediaInfo.Title
                                 .ImageIndex = iIcon
@@ -1290,17 +1345,21 @@ Public Class frmMain
                 .Items.Clear()
 
                 For iCount = 0 To aryUnused.Count - 1
-                    objLVI = New ListViewItem()
                     objMediaInfo = CType(aryUnused(iCount), MediaInfo)
 
-                    With objLVI
-                        .Name = objMediaInfo.FilePath
-                        .Text = objMediaInfo.Artist & " - " & objMediaInfo.Title
-                        .ImageIndex = Base.MediaIcon(objMediaInfo.FilePath)
-                    End With
+                    ' Media that the patterns tree holds were played.
+                    If Not IsMediaPlayed(objMediaInfo.FilePath) Then
+                        objLVI = New ListViewItem()
 
-                    .Items.Add(objLVI)
-                    objLVI = Nothing
+                        With objLVI
+                            .Name = objMediaInfo.FilePath
+                            .Text = objMediaInfo.Artist & " - " & objMediaInfo.Title
+                            .ImageIndex = Base.MediaIcon(objMediaInfo.FilePath)
+                        End With
+
+                        .Items.Add(objLVI)
+                        objLVI = Nothing
+                    End If
                 Next
 
                 StatusBarInfo("Sorting unused media.  One moment please...")
@@ -1320,6 +1379,64 @@ Public Class frmMain
         Finally
             StatusBarReset(False)
             StatusBarInfo("")
+            Me.Cursor = Cursors.Default
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Asks for the media folder and scans it for media the database knows. Cancelling the folder
+    ''' or the database choice ends the command.
+    ''' </summary>
+    Private Sub AddUnusedToList()
+        'invokes the scan of a media folder for unused media
+        Dim objFBD As FolderBrowserDialog
+        Dim sPath As String
+        Dim sDBPath As String
+
+        Try
+            objFBD = New FolderBrowserDialog()
+            sPath = Environment.GetFolderPath(Environment.SpecialFolder.MyMusic)
+
+            With objFBD
+                .Description = "Select the folder that holds your media."
+                .ShowNewFolderButton = False
+
+                If Directory.Exists(sPath) Then .SelectedPath = sPath
+
+                If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Me.Cursor = Cursors.WaitCursor
+                    sDBPath = msXMLPath
+
+                    If Not File.Exists(sDBPath) Then
+                        If Not SetDatabasePath(sDBPath) Then
+                            Exit Try
+                        End If
+                    End If
+
+                    With mobjScanner
+                        .Media = New ArrayList
+                        .UnusedPath = objFBD.SelectedPath
+                        .XMLPath = sDBPath
+                        mthrScan = New Threading.Thread(AddressOf .ScanUnused)
+                    End With
+
+                    With mthrScan
+                        .IsBackground = True
+                        .Start()
+                    End With
+
+                End If
+
+                .Dispose()
+            End With
+
+            objFBD = Nothing
+
+        Catch objException As Exception
+            logEx.LogException(objException)
+        Finally
+            GC.Collect()
             Me.Cursor = Cursors.Default
         End Try
 
@@ -1416,6 +1533,50 @@ Public Class frmMain
 
 #Region "Form Methods"
     ''' <summary>
+    ''' Creates the scanner, sets up the lists and starts reading the genres on a background
+    ''' thread; AddGenres enables the menus when they are in.
+    ''' </summary>
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+
+        Dim thrGenres As Thread
+
+        Try
+            mobjScanner = New Scanner(Me)
+
+            ReadFieldsXML(Application.StartupPath & "\DJT2.Fields.xml")
+            LoadExportColumns()
+
+            With Me.lvwMediaDetails
+                .Columns.Add("Name", 100)
+                .Columns.Add("Value", 300)
+                .View = View.Details
+            End With
+
+            With Me.lvwPlaylists
+                .Columns.Add("Playlist", 250)
+                .Columns.Add("Date", 150)
+                .View = View.Details
+            End With
+
+            ShowControls(False)
+            EnableMenus()
+
+            StatusBarInfo("Loading genres.  One moment please.")
+            mobjFinderGenre = New Finder(Me)
+            thrGenres = New Thread(AddressOf mobjFinderGenre.ScanGenres)
+
+            With thrGenres
+                .IsBackground = True
+                .Start()
+            End With
+
+        Catch objException As Exception
+            logEx.LogException(objException)
+        End Try
+
+    End Sub
+
+    ''' <summary>
     ''' The details list takes the top half, the playlists list starts 40 pixels above the middle,
     ''' and 80 pixels are left for the menu and status bars.
     ''' </summary>
@@ -1447,6 +1608,15 @@ Public Class frmMain
         Try
             Me.Cursor = Cursors.WaitCursor
             sColumnName = lvwExport.Columns(e.Column).Text
+
+            ' The Path and File columns show FilePath and FileName.
+            Select Case sColumnName.ToUpper
+                Case "PATH"
+                    sColumnName = "FilePath"
+                Case "FILE"
+                    sColumnName = "FileName"
+            End Select
+
             maryExport.Sort(New SimpleComparer(sColumnName, SortOrder.Ascending))
             Me.AddItems(maryExport, 1)
 
@@ -1599,6 +1769,111 @@ Public Class frmMain
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch objException As Exception
             logEx.LogException(objException)
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' Every song of the chosen database becomes an export row. Cancelling the choice ends the
+    ''' command.
+    ''' </summary>
+    Private Sub mnuAddDatabase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        'invokes the scan of a whole database
+        Dim sDBPath As String
+
+        Try
+            sDBPath = msXMLPath
+
+            If SetDatabasePath(sDBPath) Then
+                Me.Cursor = Cursors.WaitCursor
+
+                With mobjScanner
+                    .CurrentTab = 1
+                    .Media = maryExport
+                    .FileNames = New String() {sDBPath}
+                    mthrScan = New Threading.Thread(AddressOf .ScanDatabase)
+                End With
+
+                With mthrScan
+                    .IsBackground = True
+                    .Start()
+                End With
+            End If
+
+        Catch objException As Exception
+            logEx.LogException(objException)
+        Finally
+            GC.Collect()
+            Me.Cursor = Cursors.Default
+        End Try
+
+    End Sub
+
+    ''' <summary>
+    ''' The playlists feed the patterns tree on tab 0 and the export list on tab 1. Cancelling the
+    ''' database choice ends the command.
+    ''' </summary>
+    Private Sub mnuAddPlaylists_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        'invokes the scan of the chosen playlists
+        Dim objOFD As OpenFileDialog
+        Dim iTab As Short
+        Dim sDBPath As String
+
+        Try
+            objOFD = New OpenFileDialog()
+
+            With objOFD
+                .Title = "Select the playlists you want to add"
+                .DefaultExt = ".m3u"
+                .Filter = "Playlists (*.m3u)|*.m3u|All files (*.*)|*.*"
+                .FilterIndex = 1
+                .Multiselect = True
+
+                If .ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Me.Cursor = Cursors.WaitCursor
+                    sDBPath = msXMLPath
+                    iTab = CType(tabMain.SelectedIndex, Short)
+
+                    If Not File.Exists(sDBPath) Then
+                        If Not SetDatabasePath(sDBPath) Then
+                            Exit Try
+                        End If
+                    End If
+
+                    ' The tree and the details read the playlists again.
+                    AddPlaylists(.FileNames)
+
+                    Select Case iTab
+                        Case 0
+                            mobjScanner.Media = maryPatterns
+                        Case 1
+                            mobjScanner.Media = maryExport
+                    End Select
+
+                    With mobjScanner
+                        .CurrentTab = iTab
+                        .FileNames = objOFD.FileNames
+                        .XMLPath = sDBPath
+                        mthrScan = New Threading.Thread(AddressOf .ScanPlaylist)
+                    End With
+
+                    With mthrScan
+                        .IsBackground = True
+                        .Start()
+                    End With
+
+                End If
+
+                .Dispose()
+            End With
+
+            objOFD = Nothing
+
+        Catch objException As Exception
+            logEx.LogException(objException)
+        Finally
+            GC.Collect()
+            Me.Cursor = Cursors.Default
         End Try
 
     End Sub
@@ -1801,7 +2076,9 @@ Public Class frmMain
             sFilePath = CStr(mnuOpenFolder.Tag)
 
             If sFilePath.Trim.Length > 0 Then
-                Process.Start("explorer.exe", sFilePath)
+                ' Quoted and without the trailing backslash, so the folder arrives as one
+                ' argument and no backslash escapes the closing quote.
+                Process.Start("explorer.exe", """" & sFilePath.TrimEnd("\"c) & """")
             End If
 
         Catch objException As Exception
