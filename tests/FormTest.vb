@@ -83,6 +83,14 @@ Public MustInherit Class FormTest
         Next
     End Sub
 
+    ''' <summary>
+    ''' Waits until the scan that a menu command started has handed its media to the form.
+    ''' </summary>
+    Protected Sub WaitForScan()
+        Dim thrScan As Thread = GetType(frmMain).GetField("mthrScan", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(mfrmMain)
+        WaitFor(Function() thrScan IsNot Nothing AndAlso Not thrScan.IsAlive, "scan finished")
+    End Sub
+
     Protected Sub AssertAnswered()
         WaitFor(Function() maryAnswers.Count = 0, "all dialogs answered")
     End Sub
