@@ -51,6 +51,11 @@ Public Class FieldSelection
                         maryFields(i - 1) = oField
                         maryFields(i) = Temp
                     End If
+
+                    ' The two fields trade their Order too, so the export columns follow the move.
+                    Dim iOrder As Short = oField.Order
+                    oField.Order = Temp.Order
+                    Temp.Order = iOrder
                 
                     Exit For
                 End If

@@ -2021,6 +2021,8 @@ Public Class frmMain
                     maryFields = .FieldList
                     CreateFieldsXML(maryFields, Application.StartupPath & "\DJT2.Fields.xml")
                     LoadExportColumns()
+                    ' The rows are rebuilt for the new columns.
+                    Me.AddItems(maryExport, 1)
                 End If
 
                 .Dispose()

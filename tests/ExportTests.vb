@@ -94,21 +94,28 @@ Public Class ExportTests
     End Sub
 
     <Fact>
-    Public Sub Fields_HiddenFieldLosesItsColumnAndIsReadBackAtNextStart()
+    Public Sub Fields_MovedAndHiddenFieldsReachColumnsRowsAndNextStart()
+        Const sColumns As String = "Path,Artist,Title,Genre,BPM,Bitrate,Length,Comment,Key,Gain"
         ShowMain()
+        LoadExport()
 
         Answer(Sub(frmDialog)
-                   CType(frmDialog, FieldSelection).lvwFields.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Comment").Checked = False
-                   CType(frmDialog, FieldSelection).OK_Button.PerformClick()
+                   Dim objDialog As FieldSelection = CType(frmDialog, FieldSelection)
+                   objDialog.lvwFields.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Album").Checked = False
+                   objDialog.lvwFields.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Comment").Selected = True
+                   objDialog.cmdMoveUp.PerformClick()
+                   objDialog.cmdMoveUp.PerformClick()
+                   objDialog.OK_Button.PerformClick()
                End Sub)
         mfrmMain.mnuFields.PerformClick()
-        Assert.DoesNotContain("Comment", mfrmMain.lvwExport.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
-        Assert.Contains("<Field Name=""Comment"" Order=""10"" Visible=""False""", File.ReadAllText(msFieldsFile))
+        AssertAnswered()
+        Assert.Equal(sColumns, String.Join(",", mfrmMain.lvwExport.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text)))
+        Dim objRow As ListViewItem = ExportRow(msMusic & "/a.mp3")
+        Assert.Equal(msMusic & "/a.mp3|Alpha|Song A|House|120|320|5|nice|Am|+ 6 dB", String.Join("|", objRow.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text)))
         mfrmMain.Dispose()
 
         ShowMain()
-        Assert.Equal(10, mfrmMain.lvwExport.Columns.Count)
-        Assert.DoesNotContain("Comment", mfrmMain.lvwExport.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
+        Assert.Equal(sColumns, String.Join(",", mfrmMain.lvwExport.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text)))
     End Sub
 
     <Fact>
