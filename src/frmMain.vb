@@ -2003,8 +2003,7 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' After a confirmed change, the fields file is saved and the columns are rebuilt. Existing
-    ''' export rows keep their old values until AddItems runs again.
+    ''' After a confirmed change, the fields file is saved and the columns and export rows are rebuilt.
     ''' </summary>
     Private Sub mnuFields_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuFields.Click
         'Allows the user to select the fields that they want to work with
@@ -2021,7 +2020,6 @@ Public Class frmMain
                     maryFields = .FieldList
                     CreateFieldsXML(maryFields, Application.StartupPath & "\DJT2.Fields.xml")
                     LoadExportColumns()
-                    ' The rows are rebuilt for the new columns.
                     Me.AddItems(maryExport, 1)
                 End If
 
