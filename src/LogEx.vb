@@ -80,9 +80,6 @@ Module LogEx
                 Case LogTo.Log
                     bSuccess = SaveToLog(sInformation, sAppName, EventType)
             End Select
-
-            ' If we get this far everything was successful ...
-            bSuccess = True
         Catch exc2 As Exception
             ' We could log this, but will be wise to just ignore because
             ' we are pretty much stuck on what to do.
@@ -185,22 +182,20 @@ Module LogEx
     ''' <summary>
     ''' Appends one entry and creates the file if it is absent. Empty path and name give &lt;app
     ''' dir&gt;\ExceptionLog.txt, and a name alone gives &lt;app dir&gt;\name. A path of "C:\Logs"
-    ''' with the name "err.txt" gives "C:\Logs\err.txt". A path or name of only whitespace counts as
-    ''' empty.
+    ''' with the name "err.txt" gives "C:\Logs\err.txt", and a path alone "C:\Logs\ExceptionLog.txt". A
+    ''' path or name of only whitespace counts as empty.
     ''' </summary>
     Private Function SaveToFile(ByVal sInformation As String, ByVal sAppName As String, _
                          Optional ByVal sFileName As String = "", _
                          Optional ByVal sFilePath As String = "", _
                          Optional ByVal bClearFile As Boolean = False) As Boolean
         Dim bSuccess As Boolean = False
+        Dim swWriter As System.IO.StreamWriter = Nothing
 
         ' Returns:
         ' [True | False] 
         '       [True]: Successful, False: Failed
         Try
-            '<!-- Declaration area -----------------------------------------------
-            Dim swWriter As System.IO.StreamWriter
-
             '<!-- Write the information to file -------------------------
             ' First check to see if a file "path" was passed in
             If sFilePath.Trim.Length = 0 Then
@@ -214,8 +209,8 @@ Module LogEx
                     sFilePath = My.Application.Info.DirectoryPath & "\" & sFileName
                 End If
             Else
-                ' Add the file name to the end of the file path
-                sFilePath = sFilePath & "\" & sFileName
+                ' Add the file name, or the default one, to the end of the file path
+                sFilePath = sFilePath & "\" & If(sFileName.Trim.Length = 0, "ExceptionLog.txt", sFileName)
             End If
 
             ' Should we delete the file to start out?
@@ -249,6 +244,8 @@ Module LogEx
             ' Simply set the success flag to fail and exit
             bSuccess = False
         Finally
+            ' A write that failed leaves the writer open; release it.
+            If swWriter IsNot Nothing Then swWriter.Dispose()
             ' Always return the success flag
             SaveToFile = bSuccess
         End Try
@@ -287,7 +284,6 @@ Module LogEx
         Finally
             ' Always return the success flag
             SaveToEmail = bSuccess
-            End
         End Try
         '--------------------------------------------------------------------------
     End Function

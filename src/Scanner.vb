@@ -134,7 +134,7 @@ Public Class Scanner
     Private Sub GetLineCount()
         Dim iCtr As Integer = 0
         Dim iCount As Integer
-        Dim sr As System.IO.StreamReader
+        Dim sr As System.IO.StreamReader = Nothing
         Dim sRead As String = ""
 
         Try
@@ -156,6 +156,9 @@ Public Class Scanner
             mForm.Invoke(mdltStatusBarProgressMax, New Object() {iCount})
         Catch exp As Exception
             LogEx.LogException(exp)
+        Finally
+            ' A playlist whose reading failed is closed here.
+            If sr IsNot Nothing Then sr.Dispose()
         End Try
     End Sub
 
@@ -394,10 +397,10 @@ Public Class Scanner
                                         iLengthSeconds = 0
                                     End If
                                     ts = New TimeSpan(0, 0, iLengthSeconds)
-                                    ' Written as minutes.seconds without padding, so 5 min 7 s
-                                    ' becomes "5.7" and is later read by CDbl as 5.7. Whole hours
+                                    ' Written as minutes.seconds with two-digit seconds, so 5 min 7
+                                    ' s becomes "5.07" and is later read by Val as 5.07. Whole hours
                                     ' are dropped by TimeSpan.Minutes.
-                                    sLength = ts.Minutes & "." & ts.Seconds
+                                    sLength = ts.Minutes & "." & ts.Seconds.ToString("00")
                                 End If
 
                             Case "FAME"
@@ -458,7 +461,8 @@ Public Class Scanner
                     If IsNumeric(sBitrate) Then .Bitrate = CShort(sBitrate)
                     .Gain = sVolume
                     .Key = sKey
-                    .Length = CDbl(sLength)
+                    ' Val reads the dot in any culture, and a song without Infos as 0.
+                    .Length = Val(sLength)
                     .Comment = sComment
                     .Year = sYear
                     .Composer = sComposer
@@ -580,7 +584,7 @@ Public Class Scanner
     ''' </summary>
     Public Sub ScanPlaylist()
         Dim iCtr As Short
-        Dim sr As System.IO.StreamReader
+        Dim sr As System.IO.StreamReader = Nothing
         Dim sRead As String = ""
 
         Try
@@ -612,6 +616,8 @@ Public Class Scanner
         Catch exp As Exception
             LogEx.LogException(exp)
         Finally
+            ' A playlist whose reading failed is closed here.
+            If sr IsNot Nothing Then sr.Dispose()
             ' Placed in Finally so the form receives whatever was collected, even if a playlist
             ' fails to open or the database fails to load.
             AddItems()

@@ -221,6 +221,7 @@ Public Class frmMain
         Dim osw As StreamWriter
         Dim sPath As String
         Dim sValues As String
+        Dim sValue As String
         Dim iLoop As Integer
         Dim objMediaInfo As MediaInfo
         Dim sFilePath As String
@@ -261,7 +262,8 @@ Public Class frmMain
                     Select Case sExportType
                         Case 1
                             ' Every header and data value is followed by a comma, so each CSV line
-                            ' ends with a trailing comma.
+                            ' ends with a trailing comma. A data value with a comma, quote or line
+                            ' break is quoted, its quotes doubled.
                             For iSubCount = 0 To lvwExport.Columns.Count - 1
                                 sValues &= lvwExport.Columns(iSubCount).Text & ","
                             Next
@@ -275,7 +277,9 @@ Public Class frmMain
                                     objLVI = lvwExport.Items(iCount)
 
                                     For iSubCount = 0 To objLVI.SubItems.Count - 1
-                                        sValues &= objLVI.SubItems(iSubCount).Text & ","
+                                        sValue = objLVI.SubItems(iSubCount).Text
+                                        If sValue.IndexOfAny(New Char() {","c, """"c, ControlChars.Cr, ControlChars.Lf}) >= 0 Then sValue = """" & sValue.Replace("""", """""") & """"
+                                        sValues &= sValue & ","
                                     Next
 
                                     osw.WriteLine(sValues)
@@ -2060,6 +2064,8 @@ Public Class frmMain
                     End Select
 
                 End If
+
+                .Dispose()
             End With
 
         Catch objException As Exception

@@ -15,7 +15,7 @@ Public Class ExportTests
         LoadExport()
 
         Dim objRow As ListViewItem = ExportRow(msMusic & "/a.mp3")
-        Assert.Equal("Alpha|Song A|First|House|120|320|5|Am|+ 6 dB|nice", String.Join("|", New String() {"Artist", "Title", "Album", "Genre", "BPM", "Bitrate", "Length", "Key", "Gain", "Comment"}.Select(Function(c) Cell(objRow, c))))
+        Assert.Equal("Alpha|Song A|First|House|120|320|5|Am|+ 6 dB|nice, ""slow""", String.Join("|", New String() {"Artist", "Title", "Album", "Genre", "BPM", "Bitrate", "Length", "Key", "Gain", "Comment"}.Select(Function(c) Cell(objRow, c))))
         Assert.True(objRow.Checked)
     End Sub
 
@@ -69,7 +69,7 @@ Public Class ExportTests
 
         Dim aryCsv() As String = File.ReadAllLines(msHome & "/out.csv")
         Assert.Equal("Path,Artist,Title,Album,Genre,BPM,Bitrate,Length,Key,Gain,Comment,", aryCsv(0))
-        Assert.Equal(msMusic & "/a.mp3,Alpha,Song A,First,House,120,320,5,Am,+ 6 dB,nice,", aryCsv(1))
+        Assert.Equal(msMusic & "/a.mp3,Alpha,Song A,First,House,120,320,5,Am,+ 6 dB,""nice, """"slow"""""",", aryCsv(1))
         Assert.Equal(2, aryCsv.Length)
         Dim sHtml As String = File.ReadAllText(msHome & "/out.htm")
         Assert.Contains("<tr><td>" & msMusic & "/a.mp3</td><td>Alpha</td>", sHtml)
@@ -111,7 +111,7 @@ Public Class ExportTests
         AssertAnswered()
         Assert.Equal(sColumns, String.Join(",", mfrmMain.lvwExport.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text)))
         Dim objRow As ListViewItem = ExportRow(msMusic & "/a.mp3")
-        Assert.Equal(msMusic & "/a.mp3|Alpha|Song A|House|120|320|5|nice|Am|+ 6 dB", String.Join("|", objRow.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text)))
+        Assert.Equal(msMusic & "/a.mp3|Alpha|Song A|House|120|320|5|nice, ""slow""|Am|+ 6 dB", String.Join("|", objRow.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(c) c.Text)))
         mfrmMain.Dispose()
 
         ShowMain()

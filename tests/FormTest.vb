@@ -36,10 +36,10 @@ Public MustInherit Class FormTest
         Next
 
         File.WriteAllText(msDatabase, "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<VirtualDJ_Database Version=""6"">" & vbLf &
-            Song(msMusic & "/a.mp3", "<Display Author=""Alpha"" Title=""Song A"" Genre=""House"" Album=""First"" Year=""2001"" /><Infos SongLength=""13230000"" Bitrate=""320"" /><BPM Bpm=""22050"" /><FAME Volume=""16462"" Key=""Am"" /><Comment>nice</Comment>") &
+            Song(msMusic & "/a.mp3", "<Display Author=""Alpha"" Title=""Song A"" Genre=""House"" Album=""First"" Year=""2001"" /><Infos SongLength=""13230000"" Bitrate=""320"" /><BPM Bpm=""22050"" /><FAME Volume=""16462"" Key=""Am"" /><Comment>nice, ""slow""</Comment>") &
             Song(msMusic & "/b.mp3", "<Display Author=""Beta"" Title=""Song B"" Genre=""Techno"" /><Infos SongLength=""2646000"" /><FAME Volume=""823"" />") &
             Song(msMusic & "/c.wmv", "<Display Author=""Gamma"" Title=""Clip C"" Genre=""House"" /><Infos SongLength=""2646000"" />") &
-            Song(msMusic & "/S &amp; G.mp3", "<Display Author=""Simon"" Title=""Bridge"" Genre=""Folk"" /><Infos SongLength=""2646000"" />") &
+            Song(msMusic & "/S &amp; G.mp3", "<Display Author=""Simon"" Title=""Bridge"" Genre=""Folk"" /><Infos SongLength=""14553000"" />") &
             Song("C:\Music\NoTags.mp3", "<Display Genre=""Pop"" /><Infos SongLength=""2646000"" />") &
             Song("C:\Music\Don't &quot;Stop&quot;.mp3", "<Display Author=""Quote"" Title=""Both"" Genre=""Pop"" /><Infos SongLength=""2646000"" />") &
             "</VirtualDJ_Database>" & vbLf)

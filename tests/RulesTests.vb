@@ -1,3 +1,6 @@
+Imports System.Globalization
+Imports System.Threading
+
 ''' <summary>
 ''' The rules under the jobs: how a database entry becomes a track, and the exception log.
 ''' </summary>
@@ -5,9 +8,19 @@ Public Class RulesTests
     Inherits FormTest
 
     <Fact>
-    Public Sub DatabaseEntry_FallsBackToFileNameAndComputesGainAndFindsPathsWithXmlCharacters()
-        ShowMain()
-        LoadExport()
+    Public Sub DatabaseEntry_FallsBackToFileNameAndComputesGainAndLengthAndFindsPathsWithXmlCharacters()
+        ' A comma as decimal separator, on the scan's thread and on the form's.
+        Dim objCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
+        CultureInfo.DefaultThreadCurrentCulture = New CultureInfo("de-DE")
+        Thread.CurrentThread.CurrentCulture = CultureInfo.DefaultThreadCurrentCulture
+        Try
+            ShowMain()
+            LoadExport()
+        Finally
+            CultureInfo.DefaultThreadCurrentCulture = Nothing
+            Thread.CurrentThread.CurrentCulture = objCulture
+        End Try
+        Assert.Equal("5,3", Cell(ExportRow(msMusic & "/S & G.mp3"), "Length"))
 
         Dim objNoTags As ListViewItem = ExportRow("C:\Music\NoTags.mp3")
         Assert.Equal("NoTags|NoTags|0|1", String.Join("|", New String() {"Artist", "Title", "BPM", "Length"}.Select(Function(c) Cell(objNoTags, c))))
@@ -17,7 +30,7 @@ Public Class RulesTests
     End Sub
 
     <Fact>
-    Public Sub LogEx_AFailedScanWritesAnEntryToTheExceptionLog()
+    Public Sub LogEx_AFailedScanWritesAnEntryToTheExceptionLogAndAFailedWriteIsReported()
         Dim sLog As String = Path.GetDirectoryName(GetType(frmMain).Assembly.Location) & "/ExceptionLog.txt"
         File.Delete(sLog)
         File.WriteAllText(msDatabase, "<VirtualDJ_Database><Song")
@@ -30,5 +43,9 @@ Public Class RulesTests
 
         Assert.Empty(mfrmMain.lvwExport.Items)
         Assert.Matches("App: .*\nDate: .*\nInfo: .*Source: .*Line: ", File.ReadAllText(sLog).Replace(vbCr, ""))
+
+        Assert.False(LogEx.SaveLog(New Exception("x"), LogEx.LogTo.File, , "x.txt", msHome & "/missing"))
+        ' SaveToEmail sends nothing yet; it returns rather than ending the test run.
+        Assert.False(LogEx.SaveToEmail("Subject", "Body"))
     End Sub
 End Class
