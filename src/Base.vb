@@ -12,10 +12,10 @@ Module Base
 
      ''' <summary>
      ''' Maps the extension, ignoring case, to an icon index. A path with no dot, or with a dot only
-     ''' at the start, keeps the index 3.
+     ''' at the start, keeps the Unknown index.
      ''' </summary>
      Public Function MediaIcon(ByVal sMediaPath As String) As Short
-        Dim iImageIndex As Short = 3
+        Dim iImageIndex As Short = ePlayBar.Unknown
 
         Try
             Dim iPos As Short = sMediaPath.LastIndexOf(".")
@@ -51,11 +51,11 @@ Module Base
 
         Dim bExist As Boolean = False
         Try
-            Dim filCount As IO.FileInfo
+            Dim filEntry As IO.FileInfo
             For iIndex As Integer = 0 To aryFiles.Count - 1
-                filCount = aryFiles(iIndex)
+                filEntry = aryFiles(iIndex)
 
-                If filCount.FullName.ToUpper = sFilePath.ToUpper Then
+                If filEntry.FullName.ToUpper = sFilePath.ToUpper Then
                     bExist = True
                     Exit For
                 End If
