@@ -36,8 +36,7 @@ Public Class FieldSelection
         
             For i = 0 To lvwFields.Items.Count - 1
                 If lvwFields.Items.Item(i).Selected Then
-                    oField = New Fields()
-                    Dim Temp As New Fields
+                    Dim Temp As Fields
                     oField = maryFields(i)
                 
                     ' Swaps the field with its neighbour, then rebuilds the whole list so the rows

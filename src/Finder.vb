@@ -74,7 +74,6 @@ Partial Public Class Finder
             Dim songList As XmlNodeList = rootNode.SelectNodes("/VirtualDJ_Database/Song/Display")
 
             Dim sGenre As String = ""
-            Dim bShowTitle As Boolean = False
 
             For Each songNode As XmlNode In songList
                 sGenre = GetAttribute("Genre", songNode)

@@ -347,7 +347,6 @@ Public Class Scanner
                 Dim sBitrate As String = ""
                 Dim sLength As String = ""
                 Dim iLengthSeconds As Integer = 0
-                Dim nLength As Double = 0
                 Dim sVolume As String = ""
                 Dim sKey As String = ""
                 Dim nVolume As Double = 0

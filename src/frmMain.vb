@@ -559,7 +559,6 @@ Public Class frmMain
         Dim bExists As Boolean
         Dim sPlayed As String
         Dim iPlayed As Short
-        Dim nodChild As TreeNode
         Dim sText As String
         Dim iPos As Short
         Dim iImage As Short
@@ -567,7 +566,7 @@ Public Class frmMain
         Dim objSub As TreeNode
 
         Try
-            If nodMedia.Name.ToString().ToUpper = sMediaParent.ToUpper Then
+            If nodMedia.Name.ToUpper = sMediaParent.ToUpper Then
                 bExists = False
                 sPlayed = ""
 
@@ -1096,7 +1095,7 @@ Public Class frmMain
                     ' The count is doubled because both passes below call StatusBarProgress once
                     ' per item. With 10 items the maximum starts at 18, is raised to 20 on the
                     ' 19th step, and ends at 20 of 20.
-                    StatusBarProgressMax(CInt(aryMedia.Count - 1) * 2)
+                    StatusBarProgressMax((aryMedia.Count - 1) * 2)
                     ' The clone must be taken before the Finally block clears aryMedia. When the
                     ' caller passes maryPatterns itself, the field is moved to the copy and only
                     ' the old list is emptied.
@@ -1766,10 +1765,10 @@ Public Class frmMain
         'Displays the about dialog
         Try
 
-            MessageBox.Show(Application.ProductName.ToString & " " & _
+            MessageBox.Show(Application.ProductName & " " & _
                             Application.ProductVersion & vbCrLf & _
                             "Copyright 2010 Sample Author @ sample.example", _
-                            "About " & Application.ProductName.ToString, _
+                            "About " & Application.ProductName, _
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch objException As Exception
             logEx.LogException(objException)
@@ -1961,7 +1960,7 @@ Public Class frmMain
         Try
             Me.Cursor = Cursors.WaitCursor
 
-            Select Case CType(Me.tabMain.SelectedIndex, Short)
+            Select Case Me.tabMain.SelectedIndex
                 Case 0
                     'clear all of the views.
                     Me.tvwPatterns.Nodes.Clear()
