@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Threading
 
 ''' <summary>
-''' The rules under the jobs: how a database entry becomes a track, and the exception log.
+''' The rules under the menu commands: how a database entry becomes a track, and the exception log.
 ''' </summary>
 Public Class RulesTests
     Inherits FormTest
